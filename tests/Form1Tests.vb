@@ -3,7 +3,6 @@ Imports System.Linq
 Imports System.Runtime.CompilerServices
 Imports System.Windows.Forms
 Imports Microsoft.Win32
-Imports WindowsApplication1
 Imports Xunit
 
 ' Each test writes setup.ini beside the test's program (Application.StartupPath), as the program
@@ -49,8 +48,12 @@ Public Class Form1Tests
         Return Path.Combine(Path.GetDirectoryName(source), "..", "stubs")
     End Function
 
-    Private Function Shown(ParamArray settings() As String) As Form1
+    Private Shared Sub WriteSettings(ParamArray settings() As String)
         File.WriteAllLines(Beside("setup.ini"), {"[Install]"}.Concat(settings))
+    End Sub
+
+    Private Function Shown(ParamArray settings() As String) As Form1
+        WriteSettings(settings)
         Dim form As New Form1
         forms.Add(form)
         form.Show()
@@ -75,7 +78,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub Start_shows_Form1_with_the_icon_of_its_resources()
-        File.WriteAllLines(Beside("setup.ini"), {"[install]", "product_name=P"})
+        WriteSettings("product_name=P")
         Dim form = New Started().MainFormShown()
         forms.Add(form)
         Assert.IsType(Of Form1)(form)
