@@ -234,7 +234,7 @@ Public Class Form1
 
         ' /b makes CAD run install.scr on startup, which loads the routines first and then calls
         ' them.
-        System.Diagnostics.Process.Start(TextBox1.Text, "/b " & TextBox3.Text & "\install.scr")
+        System.Diagnostics.Process.Start(TextBox1.Text, "/b """ & TextBox3.Text & "\install.scr""")
         ' Locks the inputs so the same run cannot be repeated with changed paths.
         Button1.Enabled = False
         Button3.Enabled = False

@@ -186,22 +186,24 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub Install_unpacks_the_pack_writes_install_scr_and_starts_CAD()
-        Dim target = Path.Combine(temp, "addon")
+        ' A space in the folder's path, as under Program Files.
+        Dim target = Path.Combine(temp, "my addon")
         Dim form = Installed(target, "main.lsp", "(defun addon_setup)", "lib/util.lsp", "util")
         Assert.Equal("(defun addon_setup)", File.ReadAllText(Path.Combine(target, "main.lsp")))
         Assert.Equal("util", File.ReadAllText(Path.Combine(target, "lib", "util.lsp")))
-        Assert.Equal({"(load """ & target & "\\main.lsp"")", "(addon_setup """ & target & """)"},
-                     File.ReadAllLines(Path.Combine(target, "install.scr")))
+        Dim script = {"(load """ & target & "\\main.lsp"")", "(addon_setup """ & target & """)"}
+        Assert.Equal(script, File.ReadAllLines(Path.Combine(target, "install.scr")))
         For Each control As Control In {form.Button1, form.Button3, form.TextBox1, form.TextBox3, form.ListBox1}
             Assert.False(control.Enabled)
         Next
         Assert.Equal("Закрыть", form.Button2.Text)
         Dim log = Path.Combine(temp, "cad.log")
         For wait = 1 To 100
-            If File.Exists(log) AndAlso File.ReadAllText(log) <> "" Then Exit For
+            If File.Exists(log) AndAlso File.ReadAllLines(log).Length > script.Length Then Exit For
             Threading.Thread.Sleep(100)
         Next
-        Assert.StartsWith("zwcad.exe /b " & target, File.ReadAllText(log))
+        ' The stand-in prints the script's lines only when the script's path reached it whole.
+        Assert.Equal({"zwcad.exe /b " & target & "\install.scr"}.Concat(script), File.ReadAllLines(log))
 
         Installed(target, "main.lsp", "(defun addon_setup) ; 2")
         Assert.Equal("(defun addon_setup) ; 2", File.ReadAllText(Path.Combine(target, "main.lsp")))
