@@ -151,8 +151,7 @@ Public Class Form1
                 ' The exe name is appended directly, so InstallLocation must end with a backslash.
                 If display_name <> "" And install_path <> "" Then
                     If InStr(display_name.ToLower, "autocad") > 0 Then
-                        If FileIO.FileSystem.FileExists(install_path & "acad.exe") Or _
-                        FileIO.FileSystem.FileExists(install_path & "zwcad.exe") Then
+                        If FileIO.FileSystem.FileExists(install_path & "acad.exe") Then
                             If Not ListBox1.Items.Contains(install_path & "acad.exe") Then ListBox1.Items.Add(install_path & "acad.exe")
                         End If
                     End If
@@ -163,6 +162,7 @@ Public Class Form1
                         End If
                     End If
                 End If
+                rgKey2.Close()
             Catch ex As Exception
                 'поиск не увенчался успехом
             End Try
@@ -252,8 +252,8 @@ Public Class Form1
             TextBox3.Text = path_diag.SelectedPath
             TextBox3.Text = TextBox3.Text & "\bridanex"
             ' Choosing a drive root gives "C:\" & "\bridanex". The replacement collapses that to
-            ' "C:\bridanex".
-            TextBox3.Text = TextBox3.Text.Replace("\\", "\")
+            ' "C:\bridanex", and leaves the leading "\\" of a network path as it is.
+            TextBox3.Text = TextBox3.Text.Replace("\\bridanex", "\bridanex")
         End If
 
     End Sub
