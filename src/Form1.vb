@@ -175,7 +175,6 @@ Public Class Form1
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        Dim e_lisp As New installer_lisp_lib.files_to_file
         Dim copy_from_path As String
         Dim script As String
         copy_from_path = Application.StartupPath
