@@ -156,8 +156,7 @@ Public Class Form1
                         End If
                     End If
                     If InStr(display_name.ToLower, "zwcad") > 0 Then
-                        If FileIO.FileSystem.FileExists(install_path & "zwcad.exe") Or _
-                        FileIO.FileSystem.FileExists(install_path & "zwcad.exe") Then
+                        If FileIO.FileSystem.FileExists(install_path & "zwcad.exe") Then
                             If Not ListBox1.Items.Contains(install_path & "zwcad.exe") Then ListBox1.Items.Add(install_path & "zwcad.exe")
                         End If
                     End If
