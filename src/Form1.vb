@@ -31,7 +31,7 @@ Public Class Form1
         Dim display_version As String
         Dim install_path As String
         Dim target_folder As String = ""
-        Dim tmp
+        Dim installpath_value
         'читаем строковые ресурсы для сообщения
         info(0) = INI.Read("install", "string1")
         info(1) = INI.Read("install", "string2")
@@ -62,10 +62,10 @@ Public Class Form1
         Try
             ' GetValue returns the "" default when the value is missing and Nothing when the key
             ' is missing. Both lead to install mode.
-            tmp = My.Computer.Registry.GetValue(INI.Read("install", "target_folder_reg"), "INSTALLPATH", "")
-            If Not (tmp = Nothing) Then
+            installpath_value = My.Computer.Registry.GetValue(INI.Read("install", "target_folder_reg"), "INSTALLPATH", "")
+            If Not (installpath_value = Nothing) Then
                 'путь для установки или обновления
-                target_folder = tmp.ToString
+                target_folder = installpath_value.ToString
                 ' A registry path whose folder has been deleted falls back to install mode.
                 If Not System.IO.Directory.Exists(target_folder) Then
                     target_folder = ""
