@@ -28,7 +28,6 @@ Public Class Form1
         Dim sk1(), sk2() As String
         Dim itm, itm1 As String
         Dim display_name As String
-        Dim display_version As String
         Dim install_path As String
         Dim target_folder As String = ""
         Dim installpath_value
@@ -137,7 +136,6 @@ Public Class Form1
             Try
                 sk2 = rgKey2.GetValueNames
                 display_name = ""
-                display_version = ""
                 install_path = ""
                 For Each itm1 In sk2
                     If itm1.ToLower = "displayname" Then
